@@ -16,8 +16,8 @@ Public Class InvForm
         InitializeComponent()
 
         Try
-            ' Try to get an active Inventor session.
-            _invApp = System.Runtime.InteropServices.Marshal.GetActiveObject("Inventor.Application")
+            ' Inside the add-in the running Inventor is at hand; else try to get an active session.
+            _invApp = If(InventorApp, System.Runtime.InteropServices.Marshal.GetActiveObject("Inventor.Application"))
 
         Catch
             Try
