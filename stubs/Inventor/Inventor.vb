@@ -36,10 +36,25 @@ Public Class ItemList(Of T)
     Implements IEnumerable(Of T)
 
     Protected ReadOnly Items As New List(Of T)
+    Private ReadOnly nameOfItem As Func(Of T, String)
+
+    Protected Sub New(Optional ByVal nameOfItem As Func(Of T, String) = Nothing)
+        Me.nameOfItem = nameOfItem
+    End Sub
 
     Default Public ReadOnly Property Item(ByVal Index As Integer) As T
         Get
             Return Items(Index - 1)
+        End Get
+    End Property
+
+    ''' <summary>Throws ArgumentException when no item has that name.</summary>
+    Default Public ReadOnly Property Item(ByVal Name As String) As T
+        Get
+            For Each entry As T In Items
+                If nameOfItem(entry) = Name Then Return entry
+            Next
+            Throw New ArgumentException("No item named " & Name)
         End Get
     End Property
 
@@ -48,13 +63,6 @@ Public Class ItemList(Of T)
             Return Items.Count
         End Get
     End Property
-
-    Protected Function Named(ByVal name As String, ByVal nameOfItem As Func(Of T, String)) As T
-        For Each entry As T In Items
-            If nameOfItem(entry) = name Then Return entry
-        Next
-        Throw New ArgumentException("No item named " & name)
-    End Function
 
     Protected Function Added(ByVal entry As T) As T
         Items.Add(entry)
@@ -121,7 +129,6 @@ End Class
 Public Class Point
     Public Property X As Double
     Public Property Y As Double
-    Public Property Z As Double
 End Class
 
 Public Class View
@@ -139,14 +146,9 @@ Public Class Ribbons
     Inherits ItemList(Of Ribbon)
 
     Public Sub New()
+        MyBase.New(Function(item) item.InternalName)
         Added(New Ribbon With {.InternalName = "Drawing"}).RibbonTabs.Add("id_TabTools")
     End Sub
-
-    Public Overloads ReadOnly Property Item(ByVal InternalName As String) As Ribbon
-        Get
-            Return Named(InternalName, Function(r) r.InternalName)
-        End Get
-    End Property
 End Class
 
 Public Class Ribbon
@@ -157,15 +159,13 @@ End Class
 Public Class RibbonTabs
     Inherits ItemList(Of RibbonTab)
 
+    Public Sub New()
+        MyBase.New(Function(item) item.InternalName)
+    End Sub
+
     Friend Sub Add(ByVal internalName As String)
         Added(New RibbonTab With {.InternalName = internalName})
     End Sub
-
-    Public Overloads ReadOnly Property Item(ByVal InternalName As String) As RibbonTab
-        Get
-            Return Named(InternalName, Function(t) t.InternalName)
-        End Get
-    End Property
 End Class
 
 Public Class RibbonTab
@@ -178,13 +178,12 @@ Public Class RibbonPanels
 
     ''' <summary>The stand-in appends the panel; it does not place it by the target.</summary>
     Public Function Add(ByVal DisplayName As String, ByVal InternalName As String, ByVal ClientId As String, ByVal TargetPanelInternalName As String, ByVal InsertBeforeTargetPanel As Boolean) As RibbonPanel
-        Return Added(New RibbonPanel With {.DisplayName = DisplayName, .InternalName = InternalName})
+        Return Added(New RibbonPanel With {.DisplayName = DisplayName})
     End Function
 End Class
 
 Public Class RibbonPanel
     Public Property DisplayName As String
-    Public Property InternalName As String
     Public ReadOnly Property CommandControls As New CommandControls
 End Class
 
@@ -218,13 +217,12 @@ End Class
 
 Public Class ControlDefinitions
     Public Function AddButtonDefinition(ByVal DisplayName As String, ByVal InternalName As String, ByVal Classification As CommandTypesEnum, ByVal ClientId As String, ByVal DescriptionText As String, ByVal ToolTipText As String, ByVal StandardIcon As Object, ByVal LargeIcon As Object, ByVal ButtonDisplay As ButtonDisplayEnum) As ButtonDefinition
-        Return New ButtonDefinition With {.DisplayName = DisplayName, .InternalName = InternalName}
+        Return New ButtonDefinition With {.DisplayName = DisplayName}
     End Function
 End Class
 
 Public Class ButtonDefinition
     Public Property DisplayName As String
-    Public Property InternalName As String
 
     Public Event OnExecute(ByVal Context As NameValueMap)
 
@@ -287,17 +285,12 @@ Public Class PropertySets
     Inherits ItemList(Of PropertySet)
 
     Public Sub New()
+        MyBase.New(Function(item) item.InternalName)
         Added(New PropertySet("{F29F85E0-4FF9-1068-AB91-08002B27B3D9}", "Title", "Subject", "Author", "Keywords", "Comments", "Revision Number"))
         Added(New PropertySet("{D5CDD502-2E9C-101B-9397-08002B2CF9AE}", "Category", "Company"))
         Added(New PropertySet("{32853F0F-3444-11D1-9E93-0060B03C1CA6}", "Authority", "Description", "Designer", "Engineer", "Manufacturer", "Part Number", "Project", "Stock Number", "Vendor", "Catalog Web Link"))
         Added(New PropertySet("{D5CDD505-2E9C-101B-9397-08002B2CF9AE}"))
     End Sub
-
-    Public Overloads ReadOnly Property Item(ByVal InternalName As String) As PropertySet
-        Get
-            Return Named(InternalName, Function(s) s.InternalName)
-        End Get
-    End Property
 End Class
 
 Public Class PropertySet
@@ -306,18 +299,12 @@ Public Class PropertySet
     Public ReadOnly Property InternalName As String
 
     Friend Sub New(ByVal internalName As String, ByVal ParamArray names() As String)
+        MyBase.New(Function(item) item.Name)
         Me.InternalName = internalName
         For Each name As String In names
             Add("", name)
         Next
     End Sub
-
-    ''' <summary>Throws ArgumentException when the set has no property of that name.</summary>
-    Default Public Overloads ReadOnly Property Item(ByVal Name As String) As [Property]
-        Get
-            Return Named(Name, Function(p) p.Name)
-        End Get
-    End Property
 
     Public Function Add(ByVal PropValue As Object, ByVal Name As String) As [Property]
         Return Added(New [Property] With {.Name = Name, .Value = PropValue})
@@ -358,15 +345,13 @@ End Class
 Public Class SketchedSymbolDefinitions
     Inherits ItemList(Of SketchedSymbolDefinition)
 
+    Public Sub New()
+        MyBase.New(Function(item) item.Name)
+    End Sub
+
     Public Function Add(ByVal Name As String) As SketchedSymbolDefinition
         Return Added(New SketchedSymbolDefinition With {.Name = Name})
     End Function
-
-    Public Overloads ReadOnly Property Item(ByVal Name As String) As SketchedSymbolDefinition
-        Get
-            Return Named(Name, Function(d) d.Name)
-        End Get
-    End Property
 End Class
 
 Public Class SketchedSymbolDefinition
@@ -392,14 +377,13 @@ Public Class SketchImages
     ''' <summary>The image is always read in at once, never linked to the file.</summary>
     Public Function Add(ByVal FullFileName As String, ByVal Position As Point2d, ByVal Link As Boolean) As SketchImage
         Using source As New Bitmap(FullFileName)
-            Return Added(New SketchImage With {.Image = New Bitmap(source), .Position = Position})
+            Return Added(New SketchImage With {.Image = New Bitmap(source)})
         End Using
     End Function
 End Class
 
 Public Class SketchImage
     Public Property Image As Bitmap
-    Public Property Position As Point2d
 End Class
 
 Public Class SketchedSymbols
