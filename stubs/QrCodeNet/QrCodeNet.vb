@@ -52,9 +52,7 @@ End Class
 
 Namespace Windows.Render
     Public Enum QuietZoneModules
-        Zero = 0
         Two = 2
-        Four = 4
     End Enum
 
     Public Class FixedModuleSize
