@@ -139,11 +139,12 @@ Public Class AddinTests
                                           End Sub))
         Assert.Equal("By J. DoeBracket", text)
 
-        Assert.Equal({"No Base views found in drawing.", "Select a property"}, UseDialog(Drawing(withView:=False), Sub(form)
-                                                                                                                   form.QrCodeInput.Text = "kept"
-                                                                                                                   applied(form, "Model Properties", "Title")
-                                                                                                                   applied(form, "Drawing Properties", Nothing)
-                                                                                                               End Sub))
+        Dim refused As List(Of String) = UseDialog(Drawing(withView:=False), Sub(form)
+            form.QrCodeInput.Text = "kept"
+            applied(form, "Model Properties", "Title")
+            applied(form, "Drawing Properties", Nothing)
+        End Sub)
+        Assert.Equal({"No Base views found in drawing.", "Select a property"}, refused)
         Assert.Equal("kept", text)
     End Sub
 
