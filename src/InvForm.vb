@@ -44,8 +44,9 @@ Public Class InvForm
     Private Sub InvForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         'check how many inventor docs are open
-        If _invApp.Documents.Count = 0 Then
+        If _invApp Is Nothing OrElse _invApp.Documents.Count = 0 Then
             MsgBox("No Drawing document open.")
+            Close()
             Return
         End If
 
@@ -53,6 +54,7 @@ Public Class InvForm
         If CType(_invApp.ActiveDocument, Document).DocumentType = DocumentTypeEnum.kDrawingDocumentObject Then
         Else
             MsgBox("Need to have an Drawing document active")
+            Close()
             Return
         End If
 
@@ -184,9 +186,12 @@ Public Class InvForm
     End Sub
 
     Private Sub OkButton_Click(sender As Object, e As EventArgs) Handles OkButton.Click
-        ' The bitmap goes to a .bmp path derived from a temporary file name.
-        Dim TmpBmpOutput As String = System.IO.Path.ChangeExtension(System.IO.Path.GetTempFileName, ".bmp")
-        Dim invSymbol As SketchedSymbol
+        ' The bitmap goes to a .bmp path derived from a temporary file name; the empty temporary
+        ' file itself is deleted at once.
+        Dim TmpFile As String = System.IO.Path.GetTempFileName
+        System.IO.File.Delete(TmpFile)
+        Dim TmpBmpOutput As String = System.IO.Path.ChangeExtension(TmpFile, ".bmp")
+        Dim invSymbolDef As SketchedSymbolDefinition
         Dim symbolName As String = SketchName.Text
         Dim invDrawDoc As DrawingDocument = _invApp.ActiveDocument
 
@@ -200,9 +205,9 @@ Public Class InvForm
         End If
 
 
-        'check if name of symbol is already used
-        For Each invSymbol In invDrawDoc.ActiveSheet.SketchedSymbols
-            If invSymbol.Name = symbolName Then
+        'check if name of symbol is already used; each symbol on a sheet has its definition in the drawing
+        For Each invSymbolDef In invDrawDoc.SketchedSymbolDefinitions
+            If invSymbolDef.Name = symbolName Then
                 MsgBox("Please give Sketch Symbol a different name.")
                 Return
             End If

@@ -28,9 +28,9 @@ Public Class QRsketchSymbol
 			' constructor fails and the Catch below reports it.
 			Dim largePic1 As System.Drawing.Icon = New System.Drawing.Icon(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("dalvara.ico"))
 			
-			' A fresh Guid makes the internal name unique for each load.
+			' The internal name is the same on each load, so a ribbon saved in an earlier session finds the button.
 			commandButton1 = New InventorButton("QR-Symbol", _
-			                                    "QRsketchSymbol.Button_" & System.Guid.NewGuid.ToString(), _
+			                                    "QRsketchSymbol.Button_" & GetAddinClassId(Me.GetType()).ToString(), _
 			                                    "Create a QR sketch symbol in a drawing.", _
 			                                    "Create a QR sketch symbol in a drawing.", _
 			                                    largePic1, largePic1, _

@@ -39,6 +39,7 @@ Public Class AddinTests
     Private Shared Function UseDialog(ByVal app As Inventor.Application, ByVal act As Action(Of InvForm)) As List(Of String)
         Dim messages As New List(Of String)
         Dim failure As Exception = Nothing
+        Dim boxClosed As Boolean = False
         Dim boxes As New Timer With {.Interval = 50}
         Dim dialog As New Timer With {.Interval = 50}
         AddHandler boxes.Tick, Sub()
@@ -46,11 +47,17 @@ Public Class AddinTests
                                        Dim text As FieldInfo = box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                                        messages.Add(If(text Is Nothing, box.Text, CStr(text.GetValue(box))))
                                        box.Close()
+                                       boxClosed = True
                                    Next
                                End Sub
         AddHandler dialog.Tick, Sub()
                                     Dim form As InvForm = Forms.Application.OpenForms.OfType(Of InvForm).FirstOrDefault(Function(f) f.Visible)
-                                    If form Is Nothing Then Return
+                                    ' Waits while a message box is open and a tick after one is closed, so
+                                    ' that the dialog's Load has ended.
+                                    If form Is Nothing OrElse Forms.Application.OpenForms.Count > 1 OrElse boxClosed Then
+                                        boxClosed = False
+                                        Return
+                                    End If
                                     dialog.Stop()
                                     Try
                                         act(form)
@@ -71,8 +78,13 @@ Public Class AddinTests
 
     <Fact>
     Public Sub ActivatePutsThePanelOnTheDrawingToolsTabOnlyOnTheFirstLoadOfTheRibbon()
-        Dim panel As RibbonPanel = Panels(Drawing())(1)
+        Dim app As Inventor.Application = Drawing()
+        Dim panel As RibbonPanel = Panels(app)(1)
         Assert.Equal("QR-Symbol", panel.DisplayName)
+        Assert.Equal("QR-Symbol", panel.CommandControls(1).ControlDefinition.DisplayName)
+        ' In a later session the saved button finds the add-in's new definition by its name.
+        app.Restart()
+        Activated(app, firstTime:=False)
         Assert.Equal("QR-Symbol", panel.CommandControls(1).ControlDefinition.DisplayName)
 
         Assert.Equal(0, Panels(Activated(New Inventor.Application, firstTime:=False)).Count)
@@ -95,11 +107,11 @@ Public Class AddinTests
         Assert.Empty(UseDialog(Drawing(), Sub(form) types.AddRange(form.TypeInput.Items.Cast(Of Object))))
         Assert.Equal({"Model Properties", "Drawing Properties"}, types)
 
-        Assert.Equal({"No Drawing document open."}, UseDialog(Activated(New Inventor.Application), Sub(form) types.AddRange(form.TypeInput.Items.Cast(Of Object))))
+        ' Otherwise the dialog closes, so no Ok reaches a document that is not a drawing.
+        Assert.Equal({"No Drawing document open."}, PressOk(Activated(New Inventor.Application), "text", "QR1"))
         Dim partApp As New Inventor.Application
         partApp.Documents.Open(New Document(DocumentTypeEnum.kPartDocumentObject))
-        Assert.Equal({"Need to have an Drawing document active"}, UseDialog(Activated(partApp), Sub(form) types.AddRange(form.TypeInput.Items.Cast(Of Object))))
-        Assert.Equal(2, types.Count)
+        Assert.Equal({"Need to have an Drawing document active"}, PressOk(Activated(partApp), "text", "QR1"))
     End Sub
 
     <Fact>
@@ -179,14 +191,16 @@ Public Class AddinTests
     End Sub
 
     <Fact>
-    Public Sub OkRefusesEmptyTextEmptyNameOrANameOnTheSheet()
+    Public Sub OkRefusesEmptyTextEmptyNameOrANameInTheDrawing()
         Dim app As Inventor.Application = Drawing()
         PressOk(app, "first", "QR1")
+        app.ActiveDocument.SketchedSymbolDefinitions.Add("Unplaced")
         Assert.Equal({"Input can't be empty."}, PressOk(app, "", "QR2"))
         Assert.Equal({"Please give Sketch Symbol a name."}, PressOk(app, "second", ""))
         Assert.Equal({"Please give Sketch Symbol a different name."}, PressOk(app, "second", "QR1"))
+        Assert.Equal({"Please give Sketch Symbol a different name."}, PressOk(app, "second", "Unplaced"))
         Assert.Equal(1, app.ActiveDocument.ActiveSheet.SketchedSymbols.Count)
-        Assert.Equal(1, app.ActiveDocument.SketchedSymbolDefinitions.Count)
+        Assert.Equal(2, app.ActiveDocument.SketchedSymbolDefinitions.Count)
     End Sub
 
     <Fact>

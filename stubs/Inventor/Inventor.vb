@@ -1,7 +1,8 @@
 ' Stand-in for the host CAD system's API (Autodesk Inventor's interop assembly), which can't be
 ' had here. It is plain in-memory state with only the members the add-in calls, plus the few
-' calls the host itself makes, marked "Host side": opening a drawing, adding a view to it and
-' clicking the sheet. A button definition is executed through its own Execute. It draws nothing.
+' calls the host itself makes, marked "Host side": opening a drawing, adding a view to it,
+' clicking the sheet and starting a later session. A button definition is executed through its
+' own Execute. It draws nothing.
 Imports System.Collections.Generic
 Imports System.Drawing
 
@@ -101,6 +102,14 @@ Public Class Application
             Return Documents.Active
         End Get
     End Property
+
+    ''' <summary>
+    ''' Host side: a later session. The ribbon stays as it was saved, while the button definitions
+    ''' are gone until the add-ins make them again.
+    ''' </summary>
+    Public Sub Restart()
+        CommandManager.ControlDefinitions.Clear()
+    End Sub
 End Class
 
 Public Class Documents
@@ -191,12 +200,20 @@ Public Class CommandControls
     Inherits ItemList(Of CommandControl)
 
     Public Function AddButton(ByVal ButtonDefinition As ButtonDefinition, ByVal UseLargeIcon As Boolean, ByVal ShowText As Boolean, ByVal TargetControlInternalName As String, ByVal InsertBeforeTargetControl As Boolean) As CommandControl
-        Return Added(New CommandControl With {.ControlDefinition = ButtonDefinition})
+        Return Added(New CommandControl With {.Definitions = ButtonDefinition.Definitions, .InternalName = ButtonDefinition.InternalName})
     End Function
 End Class
 
+''' <summary>A control is saved with its definition's internal name, and finds the definition by it.</summary>
 Public Class CommandControl
-    Public Property ControlDefinition As ButtonDefinition
+    Friend Definitions As ControlDefinitions
+    Friend InternalName As String
+
+    Public ReadOnly Property ControlDefinition As ButtonDefinition
+        Get
+            Return Definitions.Item(InternalName)
+        End Get
+    End Property
 End Class
 
 Public Class CommandManager
@@ -216,13 +233,25 @@ Public Class CommandManager
 End Class
 
 Public Class ControlDefinitions
+    Inherits ItemList(Of ButtonDefinition)
+
+    Public Sub New()
+        MyBase.New(Function(item) item.InternalName)
+    End Sub
+
+    Friend Sub Clear()
+        Items.Clear()
+    End Sub
+
     Public Function AddButtonDefinition(ByVal DisplayName As String, ByVal InternalName As String, ByVal Classification As CommandTypesEnum, ByVal ClientId As String, ByVal DescriptionText As String, ByVal ToolTipText As String, ByVal StandardIcon As Object, ByVal LargeIcon As Object, ByVal ButtonDisplay As ButtonDisplayEnum) As ButtonDefinition
-        Return New ButtonDefinition With {.DisplayName = DisplayName}
+        Return Added(New ButtonDefinition With {.DisplayName = DisplayName, .InternalName = InternalName, .Definitions = Me})
     End Function
 End Class
 
 Public Class ButtonDefinition
     Public Property DisplayName As String
+    Public Property InternalName As String
+    Friend Definitions As ControlDefinitions
 
     Public Event OnExecute(ByVal Context As NameValueMap)
 
@@ -349,7 +378,9 @@ Public Class SketchedSymbolDefinitions
         MyBase.New(Function(item) item.Name)
     End Sub
 
+    ''' <summary>Throws ArgumentException when a definition has that name already.</summary>
     Public Function Add(ByVal Name As String) As SketchedSymbolDefinition
+        If Items.Exists(Function(item) item.Name = Name) Then Throw New ArgumentException("A definition is named " & Name)
         Return Added(New SketchedSymbolDefinition With {.Name = Name})
     End Function
 End Class
