@@ -49,5 +49,10 @@ Module Program
         For Each prop As [Property] In drawing.PropertySets.Item(UserDefinedSet)
             Console.WriteLine("Drawing property {0}: {1}", prop.Name, prop.Value)
         Next
+
+        ' A later session: the ribbon saved before finds the button that the add-in makes again.
+        app.Restart()
+        addin.Activate(New ApplicationAddInSite With {.Application = app}, False)
+        Console.WriteLine("Later session: Drawing > Tools > {0} panel: button {1}", tools.RibbonPanels(1).DisplayName, tools.RibbonPanels(1).CommandControls(1).ControlDefinition.DisplayName)
     End Sub
 End Module
