@@ -17,7 +17,7 @@ Module AddinGlobal
 		Dim appGuid As Guid
 		
 		If AddinType Is Nothing Then
-			appGuid = New Guid(System.Guid.Empty.ToString())
+			appGuid = Guid.Empty
 		Else
 			appGuid = AddinType.GUID
 		End If

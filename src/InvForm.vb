@@ -51,7 +51,7 @@ Public Class InvForm
         End If
 
         'is Drawing document active
-        If CType(_invApp.ActiveDocument, Document).DocumentType = DocumentTypeEnum.kDrawingDocumentObject Then
+        If _invApp.ActiveDocument.DocumentType = DocumentTypeEnum.kDrawingDocumentObject Then
         Else
             MsgBox("Need to have an Drawing document active")
             Close()
@@ -136,7 +136,7 @@ Public Class InvForm
             Case "QR-Code"
                 ' "QR-Code" is always read from the drawing's own set, whatever the type, since
                 ' that is the set SaveQRproperty writes to.
-                oPropSet = CType(_invApp.ActiveDocument, Document).PropertySets.Item("{D5CDD505-2E9C-101B-9397-08002B2CF9AE}")
+                oPropSet = _invApp.ActiveDocument.PropertySets.Item("{D5CDD505-2E9C-101B-9397-08002B2CF9AE}")
 
             Case "Title", "Author", "Subject", "Keywords", "Comments", "Revision Number"
                 oPropSet = ActiveInvDoc.PropertySets.Item("{F29F85E0-4FF9-1068-AB91-08002B27B3D9}")
@@ -238,7 +238,7 @@ Public Class InvForm
                 PropertyInput.Items.Clear()
 
                 'Check is Drawing contains QR-COde property
-                Dim invCustomSet As Inventor.PropertySet = CType(_invApp.ActiveDocument, Document).PropertySets.Item("{D5CDD505-2E9C-101B-9397-08002B2CF9AE}")
+                Dim invCustomSet As Inventor.PropertySet = _invApp.ActiveDocument.PropertySets.Item("{D5CDD505-2E9C-101B-9397-08002B2CF9AE}")
                 Dim qrprop As Inventor.Property = Nothing
                 Dim qrpropExist As Boolean = True
 
