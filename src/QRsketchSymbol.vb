@@ -78,7 +78,7 @@ Public Class QRsketchSymbol
 	End Sub
 	
 	Public Sub Deactivate() Implements Inventor.ApplicationAddInServer.Deactivate
-		' Release the buton definition COM object.
+		' Release the button definition COM objects.
 		For Each CommandButton As InventorButton In ButtonList
 			If CommandButton.ButtonDef IsNot Nothing Then
 				' FinalReleaseComObject drops every reference held through the wrapper, so these
@@ -88,14 +88,14 @@ Public Class QRsketchSymbol
 		Next
 		
 		If Not RibbonPanel Is Nothing Then
-			' Release the result ribbon panel COM object
-			Runtime.InteropServices.Marshal.FinalReleaseComObject(RibbonPanel)
+			' Release the ribbon panel COM object
+			Marshal.FinalReleaseComObject(RibbonPanel)
 		End If
 		
 		'Release the InventorApplication COM object
 		If Not InventorApp Is Nothing Then
 			' Released after the button definitions and panel that were obtained through it.
-			Runtime.InteropServices.Marshal.FinalReleaseComObject(InventorApp)
+			Marshal.FinalReleaseComObject(InventorApp)
 		End If
 	End Sub
 	
@@ -106,12 +106,12 @@ Public Class QRsketchSymbol
 	
 	Public ReadOnly Property Automation() As Object Implements Inventor.ApplicationAddInServer.Automation
 		Get
-			' This property is provided to expose the API for this Symbol.
-			' This property can be used by other Symbols to access
-			' the functionality of this Symbol via this Symbol's API.
-			' Exposing the Inventor API via this object is the responsibility of the Symbol developer.
-			' Typically a class is defined that exposes the entire API of the Symbol.
-			' The QRsketch class is one place the automation interface
+			' This property is provided to expose the API for this add-in.
+			' This property can be used by other add-ins to access
+			' the functionality of this add-in via this add-in's API.
+			' Exposing the Inventor API via this object is the responsibility of the add-in developer.
+			' Typically a class is defined that exposes the entire API of the add-in.
+			' The QRsketchSymbol class is one place the automation interface
 			' could be implemented.
 			Return Nothing
 		End Get
