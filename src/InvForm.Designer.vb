@@ -131,14 +131,12 @@ Partial Class InvForm
         '
         'PropertyInput
         '
-        Me.PropertyInput.DisplayMember = "gtrfdc"
         Me.PropertyInput.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.PropertyInput.FormattingEnabled = True
         Me.PropertyInput.Location = New System.Drawing.Point(208, 35)
         Me.PropertyInput.Name = "PropertyInput"
         Me.PropertyInput.Size = New System.Drawing.Size(190, 21)
         Me.PropertyInput.TabIndex = 23
-        Me.PropertyInput.ValueMember = "gtrfdc"
         '
         'TypeInput
         '
